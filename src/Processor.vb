@@ -58,6 +58,7 @@ Public Class Processor
             ' ExecSQL reports failure with False instead of throwing, so the connector's stored
             ' exception is raised here.
             If clsGlobal.gdbcConnector.ExecSQL(sSQL) = False Then Throw clsGlobal.gdbcConnector.GetErrorException
+            _iLogCounter += 1
         Catch ex As Exception
             Throw ex
         End Try
