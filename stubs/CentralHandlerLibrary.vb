@@ -1,5 +1,5 @@
-' Stand-in for the maker's CentralHandlerLibrary, which can't be had: Handler keeps the settings that
-' it is made with and shows each error that it is handed in a message box.
+' Stand-in for the maker's CentralHandlerLibrary, which can't be had: Handler keeps the application
+' name that it is made with and shows each error that it is handed in a message box, under that name.
 Imports System.Windows.Forms
 
 Namespace CentralHandlerLibrary
