@@ -43,6 +43,7 @@ Friend Class clsGlobal
         Try
             ' Must be set before IsLogFileExist and CreateBlankLogFile, which both read it.
             _sLogFileName = sDefaultLogFileName
+            If Not gdbcConnector Is Nothing Then CType(gdbcConnector, DBConnector.AccessDatabase).CloseConnection()
             gdbcConnector = New DBConnector.AccessDatabase
 
             If Not IsLogFileExist() Then
@@ -91,8 +92,9 @@ Friend Class clsGlobal
         Try
 
             Dim streamLog As Stream = Assembly.GetExecutingAssembly.GetManifestResourceStream(Assembly.GetExecutingAssembly.GetName.Name.ToString & "." & _sLogFileName)
-            Dim a() As Byte = New Byte(CType(streamLog.Length, Integer)) {}
+            Dim a() As Byte = {}
             If Not IsNothing(streamLog) Then
+                a = New Byte(CType(streamLog.Length, Integer) - 1) {}
                 streamLog.Read(a, 0, CInt(streamLog.Length))
                 streamLog.Close()
             End If

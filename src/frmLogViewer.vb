@@ -253,12 +253,14 @@ Public Class frmLogViewer
 
     Private Sub ShowDetail()
         Try
+            If Me.lvwListing.SelectedItems.Count < 1 Then Exit Sub
             Dim frmDetail As New frmLogDetail
             frmDetail.LogInfo = Me.GetLogInfo
             ' The detail form keeps this reference so it can call GetNextLogInfo and
             ' GetPreviousLogInfo, which move the selection in this list.
             frmDetail.frmParentObject = Me
             frmDetail.ShowDialog(Me)
+            frmDetail.Dispose()
         Catch ex As Exception
             gchlHandler.Err_Handler(System.Reflection.MethodBase.GetCurrentMethod.Name, ex, MsgBoxStyle.Critical)
         End Try

@@ -37,11 +37,11 @@ Namespace DBConnector
 
         ''' <summary>
         ''' The caller's path may join its parts with "\", which SQLite does not map, so the
-        ''' separator is made this system's.
+        ''' separator is made this system's. As with Access, a missing file fails to open and is not made.
         ''' </summary>
         Public Function OpenConnection(ByVal sDatabaseFile As String) As Boolean
             Try
-                _cnConnection = New SqliteConnection("Data Source=" & sDatabaseFile.Replace("\"c, IO.Path.DirectorySeparatorChar))
+                _cnConnection = New SqliteConnection("Data Source=" & sDatabaseFile.Replace("\"c, IO.Path.DirectorySeparatorChar) & ";FailIfMissing=True")
                 _cnConnection.Open()
                 Return True
             Catch ex As Exception
@@ -49,6 +49,10 @@ Namespace DBConnector
                 Return False
             End Try
         End Function
+
+        Public Sub CloseConnection()
+            If Not _cnConnection Is Nothing Then _cnConnection.Close()
+        End Sub
 
         Public Sub ClearErrorException()
             _exError = Nothing
