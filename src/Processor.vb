@@ -36,7 +36,7 @@ Public Class Processor
                 GetSQL_InsertLog += "   " + .Str2SQL(sSource) + vbCrLf
                 GetSQL_InsertLog += "   ," + .Str2SQL(sDescription) + vbCrLf
                 GetSQL_InsertLog += "   ," + .Str2SQL(sUsername) + vbCrLf
-                GetSQL_InsertLog += "   ," + CStr(0) + vbCrLf
+                GetSQL_InsertLog += "   ,0" + vbCrLf
                 GetSQL_InsertLog += "   , Now() " + vbCrLf
                 GetSQL_InsertLog += "   , " + CStr(eType) + vbCrLf
                 GetSQL_InsertLog += ")" + vbCrLf

@@ -91,7 +91,7 @@ Friend Class clsGlobal
 
         Try
 
-            Dim streamLog As Stream = Assembly.GetExecutingAssembly.GetManifestResourceStream(Assembly.GetExecutingAssembly.GetName.Name.ToString & "." & _sLogFileName)
+            Dim streamLog As Stream = Assembly.GetExecutingAssembly.GetManifestResourceStream(Assembly.GetExecutingAssembly.GetName.Name & "." & _sLogFileName)
             Dim a() As Byte = {}
             If Not IsNothing(streamLog) Then
                 a = New Byte(CType(streamLog.Length, Integer) - 1) {}
