@@ -201,12 +201,12 @@ Friend Class clsGlobal
                     lvItem = New ListViewItem(isItems)
 
                     ' Val reads the leading number of the text and returns 0 for non-numeric
-                    ' input. Types 1 and 2 use the image with the same index, and anything else
-                    ' uses image 0.
+                    ' input. Warning (1) and Information (2) use the image with their number,
+                    ' and anything else uses image 0.
                     Select Case Val(CType(meItemEnumerator.Current, DataRow)("LogType").ToString)
-                        Case 2
+                        Case eLogType.InformationLog
                             lvItem.ImageIndex = 2
-                        Case 1
+                        Case eLogType.WarningLog
                             lvItem.ImageIndex = 1
                         Case Else
                             lvItem.ImageIndex = 0
