@@ -67,7 +67,7 @@ Public Class frmLogViewer
         Dim oDataSet As DataSet = Nothing
         Try
 
-            'Buid the condition SQL
+            'Build the condition SQL
 
             Dim sCondition As String = ""
             ' Both pickers are hidden, so no WHERE clause is added and every entry is listed;
